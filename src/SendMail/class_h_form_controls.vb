@@ -4,7 +4,7 @@ Public Class Class_h_form_controls
     ''' Empty text returns xnullvalue, and any other text is returned as a String. Errors also
     ''' return xnullvalue and are logged.
     ''' </summary>
-    Public Shared Function textbox_nz(ByVal xtextbox As System.Windows.Forms.TextBox, ByVal xnullvalue) As Object
+    Public Shared Function textbox_nz(ByVal xtextbox As System.Windows.Forms.TextBox, ByVal xnullvalue As Object) As Object
         Dim xr As Object
         xr = xnullvalue
         Try
