@@ -19,7 +19,8 @@ namespace sendmail
             var body = args[4];
             var subject = args[5];
 
-            var client = new SmtpClient("smtp.gmail.com", 587);
+            // SMTP_SERVER names another server; port 587 and STARTTLS stay.
+            var client = new SmtpClient(Environment.GetEnvironmentVariable("SMTP_SERVER") ?? "smtp.gmail.com", 587);
             // Port 587 takes a plain connection upgraded with STARTTLS, so this must stay true or
             // the server refuses login.
             client.EnableSsl = true;

@@ -23,6 +23,15 @@ namespace selladex
         [DispId(8)] void init2(string server, int port, string user, string pwd, bool use_ssl);
     }
 
+    /// <summary>
+    /// The COM event interface of selladex_class; the class raises no events.
+    /// </summary>
+    [GuidAttribute("DB389FA7-0559-475B-9481-2EEB8324112B"),
+     InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIDispatch)]
+    public interface selladex_events
+    {
+    }
+
     [GuidAttribute("BCCC79F1-6242-43A6-BCE6-0990C8244A89"),
      ClassInterfaceAttribute(ClassInterfaceType.None),
      ComSourceInterfaces(typeof(selladex_events))]
