@@ -101,7 +101,7 @@ Module Allgemein
         Dim v As String
 
         'Programm kann nur 1x gestartet werden
-        Dim v_i As Integer = Class_h_environment.Process_is_running(Class_h.programm_datei())
+        Dim v_i As Integer = Class_h_environment.Process_is_running(Class_h_file.filename_without_extension_get(Class_h.programm_datei()))
         ' The count includes this process, so a value above 1 means another instance is already
         ' running.
         If v_i > 1 Then

@@ -412,7 +412,7 @@ Public Class Class_sendmail
                         If Not Exists(xatt) Then
                             Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "send_mail_smtp()", "Attachment", "Datei '" & xatt & " nicht vorhanden")
                         Else
-                            message.Attachments.Add(New Attachment(xfeld4(ii)))
+                            message.Attachments.Add(New Attachment(xatt))
                         End If
                     Catch ex As Exception
                         Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "send_mail_smtp()", "Attachment", " Datei '" & xatt & "': " & Err.Description)
@@ -623,7 +623,7 @@ Public Class Class_sendmail
                         If Not Exists(xatt) Then
                             Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "send_outlook()", "Attachment", "Datei '" & xatt & " nicht vorhanden")
                         Else
-                            outlookMail.attachments.add(xfeld4(ii))
+                            outlookMail.attachments.add(xatt)
                         End If
                     Catch ex As Exception
                         Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "send_outlook()", "Attachment", " Datei '" & xatt & "': " & Err.Description)

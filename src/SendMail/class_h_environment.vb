@@ -78,7 +78,11 @@ Public Class Class_h_environment
         Dim xi As Integer, xanz As Integer = 0, ptarray() As Process
         ptarray = Process.GetProcesses
         For xi = 0 To ptarray.Length - 1
-            If LCase(xprocess_name) = LCase(ptarray(xi).ProcessName) Then xanz += 1
+            ' A process that ends while its name is read is skipped.
+            Try
+                If LCase(xprocess_name) = LCase(ptarray(xi).ProcessName) Then xanz += 1
+            Catch ex As InvalidOperationException
+            End Try
         Next
         Return xanz
     End Function

@@ -227,7 +227,7 @@ Public Class start
             ' Every value is put in quotes, and the password goes into the clipboard as typed.
             Dim command As String = "sendmail.exe "
             command = command & " -s=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_server, "") & ControlChars.Quote
-            command = command & " -p=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_server_port, "") & ControlChars.Quote
+            command = command & " -port=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_server_port, "") & ControlChars.Quote
             command = command & " -u=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_user, "") & ControlChars.Quote
             command = command & " -p=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_pwd, "") & ControlChars.Quote
             command = command & " -f=" & ControlChars.Quote & Class_h_form_controls.textbox_nz(f.smtp_from, "") & ControlChars.Quote
