@@ -18,6 +18,8 @@ Public Class FormTests
                 .SMTP_BCC.Text = "hidden@example.com"
                 .mail_importance.Checked = True
                 .smtp_ssl.Checked = True
+                .smtp_user.Text = "user"
+                .smtp_pwd.Text = "secret"
                 .mail_attachment.Text = Path.Combine(Folder, "a.txt") & "; " & Path.Combine(Folder, "missing.txt") & "; " & Path.Combine(Folder, "b.txt")
             End With
             ' The test trusts its own server's certificate.

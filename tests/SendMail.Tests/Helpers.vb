@@ -8,8 +8,8 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Debian's aiosmtpd on 127.0.0.1 and a free port, storing each message in a maildir; with tls it
-''' offers STARTTLS with a self-signed certificate and requires it.
+''' Debian's aiosmtpd on 127.0.0.1 and a free port, through tests/smtp_server.py, storing each
+''' message in a maildir; with tls it requires STARTTLS and takes any login.
 ''' </summary>
 Public Class SmtpServer
     Implements IDisposable
@@ -19,25 +19,14 @@ Public Class SmtpServer
     Private ReadOnly server As Process
 
     Public Sub New(Optional tls As Boolean = False)
-        For Each d In {"tmp", "new", "cur"}
-            Directory.CreateDirectory(Path.Combine(Folder, "mail", d))
-        Next
+        Directory.CreateDirectory(Folder)
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Port = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
-        Dim args = "-m aiosmtpd -n -l 127.0.0.1:" & Port & " -c aiosmtpd.handlers.Mailbox mail"
-        If tls Then
-            Process.Start(New ProcessStartInfo("openssl", "req -x509 -newkey rsa:2048 -nodes -subj /CN=localhost -days 1 -keyout key.pem -out cert.pem") With {
-                .UseShellExecute = False, .WorkingDirectory = Folder, .RedirectStandardError = True}).WaitForExit()
-            args &= " --tlscert cert.pem --tlskey key.pem"
-        End If
-        Dim start As New ProcessStartInfo("/usr/bin/python3", args) With {.UseShellExecute = False, .WorkingDirectory = Folder}
-        ' Mono's TLS client offers only signature algorithms that OpenSSL's default level refuses.
-        File.WriteAllText(Path.Combine(Folder, "openssl.cnf"), "openssl_conf = init" & vbLf & "[init]" & vbLf & "ssl_conf = ssl" & vbLf &
-                          "[ssl]" & vbLf & "system_default = tls" & vbLf & "[tls]" & vbLf & "CipherString = DEFAULT:@SECLEVEL=0" & vbLf)
-        start.EnvironmentVariables("OPENSSL_CONF") = Path.Combine(Folder, "openssl.cnf")
-        server = Process.Start(start)
+        Dim script = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "smtp_server.py")
+        server = Process.Start(New ProcessStartInfo("/usr/bin/python3", script & " " & Port & " mail" & If(tls, " --tls", "")) With {
+            .UseShellExecute = False, .WorkingDirectory = Folder})
         For i = 1 To 200
             Try
                 Using c As New TcpClient("127.0.0.1", Port)
