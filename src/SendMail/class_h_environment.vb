@@ -78,10 +78,17 @@ Public Class Class_h_environment
         Dim xi As Integer, xanz As Integer = 0, ptarray() As Process
         ptarray = Process.GetProcesses
         For xi = 0 To ptarray.Length - 1
-            ' A process that ends while its name is read is skipped.
+            ' A process that ends, or cannot be read, while its name is read is skipped.
             Try
-                If LCase(xprocess_name) = LCase(ptarray(xi).ProcessName) Then xanz += 1
-            Catch ex As InvalidOperationException
+                If LCase(xprocess_name) = LCase(ptarray(xi).ProcessName) Then
+                    xanz += 1
+                ElseIf LCase(ptarray(xi).ProcessName) Like "mono*" Then
+                    ' Under Mono another program is named after the runtime; the program file that it
+                    ' runs stands on its command line.
+                    Dim xexe As String = Array.Find(Split(IO.File.ReadAllText("/proc/" & ptarray(xi).Id & "/cmdline"), vbNullChar), Function(x) LCase(x) Like "*.exe")
+                    If LCase(Class_h_file.filename_without_extension_get(xexe)) = LCase(xprocess_name) Then xanz += 1
+                End If
+            Catch ex As Exception
             End Try
         Next
         Return xanz

@@ -42,14 +42,18 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub A_second_instance_is_refused_and_sends_nothing()
-        Using server As New SmtpServer, first As New ProgramCopy(), second As New ProgramCopy(
+        Using server As New SmtpServer, app As New ProgramCopy(
             "SMTP_Server=127.0.0.1" & vbLf & "SMTP_Server_port=" & server.Port & vbLf & "from=me@example.com" & vbLf &
-            "to=a@example.com" & vbLf & "mail_subject=Subject")
-            ' Without settings the first instance waits for the user.
-            Dim waiting = first.Start("")
-            Thread.Sleep(3000)
-            Dim refused = second.Start("")
-            Thread.Sleep(10000)
+            "to=a@example.com" & vbLf & "mail_subject=Subject" & vbLf & "log=1")
+            ' Without a subject the first instance waits for the user.
+            Dim waiting = app.Start("-subject=")
+            For i = 1 To 100
+                If app.Log.Contains("kein Betreff") Then Exit For
+                Thread.Sleep(100)
+            Next
+            Dim refused = app.Start("")
+            ' Had it started, it would have sent by now.
+            Thread.Sleep(15000)
 
             Assert.False(waiting.HasExited)
             Assert.False(refused.HasExited, "the second instance waits on its message box")
