@@ -32,9 +32,8 @@ Public Class Class_h
         Try
             If Not System.IO.File.Exists(xdatei) Then Return ""
             For Each xline As String In System.IO.File.ReadAllLines(xdatei, System.Text.Encoding.Default)
-                Dim xpos As Integer = InStr(xline, "=")
-                If xpos > 0 AndAlso LCase(Trim(Left(xline, xpos - 1))) = LCase(Trim(xkey)) Then
-                    xr = Trim(Mid(xline, xpos + 1))
+                If ini_zeile_hat_key(xline, xkey) Then
+                    xr = Trim(Mid(xline, InStr(xline, "=") + 1))
                     Exit For
                 End If
             Next
@@ -55,8 +54,7 @@ Public Class Class_h
             If System.IO.File.Exists(xdatei) Then xlines.AddRange(System.IO.File.ReadAllLines(xdatei, System.Text.Encoding.Default))
             Dim xfound As Boolean = False
             For xi As Integer = 0 To xlines.Count - 1
-                Dim xpos As Integer = InStr(xlines(xi), "=")
-                If xpos > 0 AndAlso LCase(Trim(Left(xlines(xi), xpos - 1))) = LCase(Trim(xkey)) Then
+                If ini_zeile_hat_key(xlines(xi), xkey) Then
                     xlines(xi) = xkey & "=" & xvalue
                     xfound = True
                     Exit For
@@ -69,6 +67,14 @@ Public Class Class_h
             error_description = Err.Description
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' True when the line is "xkey=..."; keys match without regard to case.
+    ''' </summary>
+    Private Shared Function ini_zeile_hat_key(ByVal xline As String, ByVal xkey As String) As Boolean
+        Dim xpos As Integer = InStr(xline, "=")
+        Return xpos > 0 AndAlso LCase(Trim(Left(xline, xpos - 1))) = LCase(Trim(xkey))
     End Function
 
     ''' <summary>

@@ -27,7 +27,7 @@ Public Class OutlookTests
             .smtp_cc.Text = "c@example.com;d@example.com;"
             .SMTP_BCC.Text = "e@example.com; f@example.com"
             .mail_importance.Checked = True
-            .mail_attachment.Text = Path.Combine(Folder, "a.txt") & "; " & Path.Combine(Folder, "missing.txt")
+            .mail_attachment.Text = Path.Combine(Folder, "missing.txt") & "; " & Path.Combine(Folder, "a.txt")
         End With
 
         Call New Class_sendmail().start_send()
