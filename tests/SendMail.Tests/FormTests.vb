@@ -153,7 +153,6 @@ Public Class FormTests
 
     <Fact>
     Public Sub Help_stops_the_countdown_and_opens_the_help_page()
-        Fill("25", "Help")
         Allgemein.f.Timer_update.Enabled = True
         Class_h.error_description = ""
 
