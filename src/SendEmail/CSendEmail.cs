@@ -57,98 +57,104 @@ namespace SendEmail
 		/// </summary>
 		public void SendMessage(string subject, string messageBody, string fromAddress, string toAddress, string ccAddress)
 		{
-			MailMessage MsgObj = new MailMessage();
-			SmtpClient SMTPObj = new SmtpClient();
-
-			MsgObj.From = new MailAddress(fromAddress);
-			if(toAddress.Trim().Length > 0)
+			using (MailMessage MsgObj = new MailMessage())
+			using (SmtpClient SMTPObj = new SmtpClient())
 			{
-				string[] arrToAddress;
-				// Each part after splitting on ';' must be a valid address, so a trailing ';'
-				// gives an empty entry that makes MailAddress throw.
-				arrToAddress = toAddress.Split(';');
-
-				foreach(string To in arrToAddress)
+				MsgObj.From = new MailAddress(fromAddress);
+				if(toAddress.Trim().Length > 0)
 				{
-					// Trim returns a new string and the result is discarded, so the untrimmed part
-					// is what gets added.
-					To.Trim();
-					MsgObj.To.Add(new MailAddress(To));
-				}
-			}
-			if(ccAddress.Trim().Length > 0)
-			{
-				string[] arrCCAddress;
-				arrCCAddress = ccAddress.Split(';');
-				foreach(string CC in arrCCAddress)
-				{
-					CC.Trim();
-					MsgObj.CC.Add(new MailAddress(CC));
-				}
-			}
-			MsgObj.Subject = subject.Trim();
-			MsgObj.Body = messageBody.Trim();
-			SMTPObj.Host = mSMTPServer.Trim();
+					string[] arrToAddress;
+					// Each part after splitting on ';' is one address; empty parts, as from a
+					// trailing or doubled ';', are skipped.
+					arrToAddress = toAddress.Split(';');
 
-			SMTPObj.Send(MsgObj);
+					foreach(string To in arrToAddress)
+					{
+						if(To.Trim().Length > 0)
+							MsgObj.To.Add(new MailAddress(To.Trim()));
+					}
+				}
+				if(ccAddress.Trim().Length > 0)
+				{
+					string[] arrCCAddress;
+					arrCCAddress = ccAddress.Split(';');
+					foreach(string CC in arrCCAddress)
+					{
+						if(CC.Trim().Length > 0)
+							MsgObj.CC.Add(new MailAddress(CC.Trim()));
+					}
+				}
+				MsgObj.Subject = subject.Trim();
+				MsgObj.Body = messageBody.Trim();
+				SMTPObj.Host = mSMTPServer.Trim();
+
+				SMTPObj.Send(MsgObj);
+			}
 		}
 
 		public void SendMessagex(string subject, string messageBody, string fromAddress, string toAddress, string ccAddress,
 			string bccAddress, string attachments)
 		{
-			MailMessage MsgObj = new MailMessage();
+			// The attachments are disposed with the message, which closes their files.
+			using (MailMessage MsgObj = new MailMessage())
+			using (MsgObj.Attachments)
+			{
+				MsgObj.From = new MailAddress(fromAddress);
 
-			MsgObj.From = new MailAddress(fromAddress);
-
-			if(toAddress.Trim().Length > 0)
-			{
-				string[] arrToAddress;
-				arrToAddress = toAddress.Split(';');
-				foreach(string To in arrToAddress)
+				if(toAddress.Trim().Length > 0)
 				{
-					MsgObj.To.Add(new MailAddress(To));
+					string[] arrToAddress;
+					arrToAddress = toAddress.Split(';');
+					foreach(string To in arrToAddress)
+					{
+						if(To.Trim().Length > 0)
+							MsgObj.To.Add(new MailAddress(To.Trim()));
+					}
 				}
-			}
-			if(ccAddress.Trim().Length > 0)
-			{
-				string[] arrCCAddress;
-				arrCCAddress = ccAddress.Split(';');
-				foreach(string CC in arrCCAddress)
+				if(ccAddress.Trim().Length > 0)
 				{
-					MsgObj.CC.Add(new MailAddress(CC));
+					string[] arrCCAddress;
+					arrCCAddress = ccAddress.Split(';');
+					foreach(string CC in arrCCAddress)
+					{
+						if(CC.Trim().Length > 0)
+							MsgObj.CC.Add(new MailAddress(CC.Trim()));
+					}
 				}
-			}
-			if(bccAddress.Trim().Length > 0)
-			{
-				string[] arrbccAddress;
-				arrbccAddress = bccAddress.Split(';');
-				foreach(string bcc in arrbccAddress)
+				if(bccAddress.Trim().Length > 0)
 				{
-					MsgObj.Bcc.Add(new MailAddress(bcc));
+					string[] arrbccAddress;
+					arrbccAddress = bccAddress.Split(';');
+					foreach(string bcc in arrbccAddress)
+					{
+						if(bcc.Trim().Length > 0)
+							MsgObj.Bcc.Add(new MailAddress(bcc.Trim()));
+					}
 				}
-			}
-			if(attachments.Trim().Length > 0)
-			{
-				string[] arrAttachments;
-				// Each part is taken as a file path and the file is read when the Attachment is
-				// created.
-				arrAttachments = attachments.Split(';');
-				foreach(string att in arrAttachments)
+				if(attachments.Trim().Length > 0)
 				{
-					MsgObj.Attachments.Add(new Attachment(att));
+					string[] arrAttachments;
+					// Each non-empty part is taken as a file path, trimmed, and the file is
+					// opened when the Attachment is created.
+					arrAttachments = attachments.Split(';');
+					foreach(string att in arrAttachments)
+					{
+						if(att.Trim().Length > 0)
+							MsgObj.Attachments.Add(new Attachment(att.Trim()));
+					}
 				}
-			}
 			
-			MsgObj.Subject = subject;
-			MsgObj.Body = messageBody;
-			SmtpClient SMTPObj = new SmtpClient(mSMTPServer, mSMTPPort);
-			
-			
-				// Credentials are always set here, even when the username and password are empty.
-				SMTPObj.Credentials = new System.Net.NetworkCredential(mSMTPUsername, mSMTPPassword);
-				SMTPObj.EnableSsl = mSMTPSSL;
+				MsgObj.Subject = subject;
+				MsgObj.Body = messageBody;
+				using (SmtpClient SMTPObj = new SmtpClient(mSMTPServer, mSMTPPort))
+				{
+					// Credentials are always set here, even when the username and password are empty.
+					SMTPObj.Credentials = new System.Net.NetworkCredential(mSMTPUsername, mSMTPPassword);
+					SMTPObj.EnableSsl = mSMTPSSL;
 			   
-				SMTPObj.Send(MsgObj);
+					SMTPObj.Send(MsgObj);
+				}
+			}
 		}
 
 		

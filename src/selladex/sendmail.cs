@@ -71,7 +71,7 @@ namespace selladex
             // header collection instead of setting the address properties.
             if (field == "From")
             {
-                Regex non_domain_re = new Regex(@"@localhost([^\.])");
+                Regex non_domain_re = new Regex(@"@localhost([^\.]|$)");
                 value = non_domain_re.Replace(value, "@example.com$1");
                 MailAddress header_value = new MailAddress(value);
                 msg.From = header_value;
@@ -130,7 +130,17 @@ namespace selladex
             // SSL is applied here rather than in init, so the choice made at init time takes
             // effect only when the message is sent.
             smtp.EnableSsl = use_ssl;
-            smtp.Send(msg);
+            // The message is sent once: then it, its attachments and the client are released.
+            try
+            {
+                smtp.Send(msg);
+            }
+            finally
+            {
+                msg.Attachments.Dispose();
+                msg.Dispose();
+                smtp.Dispose();
+            }
             return true;
         }
     }

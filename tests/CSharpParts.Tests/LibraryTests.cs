@@ -20,7 +20,7 @@ namespace CSharpParts.Tests
         public void CSendEmail_SendMessage_sends_To_and_CC_through_port_25()
         {
             var sender = new SendEmail.CSendEmail { SMTPServer = "127.0.0.1" };
-            sender.SendMessage("SendMessage", "Hello", "me@example.com", "a@example.com;b@example.com", "c@example.com;d@example.com");
+            sender.SendMessage("SendMessage", "Hello", "me@example.com", "a@example.com; b@example.com;", "c@example.com;;d@example.com;");
 
             var mail = servers.Plain.Mail("SendMessage");
             Assert.Contains("To: a@example.com, b@example.com", mail);
@@ -39,8 +39,10 @@ namespace CSharpParts.Tests
             {
                 SMTPServer = "127.0.0.1", SMTPPort = 587, SMTPSSL = true, SMTPUsername = "user", SMTPPassword = "secret"
             };
-            sender.SendMessagex("SendMessagex", "Hello", "me@example.com", "a@example.com;b@example.com", "c@example.com",
-                "hidden@example.com;hidden2@example.com", first + ";" + second);
+            sender.SendMessagex("SendMessagex", "Hello", "me@example.com", "a@example.com;b@example.com;", "c@example.com;",
+                "hidden@example.com;;hidden2@example.com;", first + "; " + second + ";");
+            // The attachment files are closed again.
+            using (File.Open(first, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
 
             var mail = servers.Tls.Mail("SendMessagex");
             Assert.Contains("X-RcptTo: a@example.com, b@example.com, c@example.com, hidden@example.com, hidden2@example.com", mail);
@@ -68,6 +70,17 @@ namespace CSharpParts.Tests
             Assert.DoesNotContain("Cc:", html);
             Assert.Contains("Content-Type: text/html", html);
             Assert.Contains("<b>Html</b>", html);
+        }
+
+        [Fact]
+        public void SetSendMailMessage_logs_in_with_the_given_user()
+        {
+            using (var server = new SmtpServer(25, "--auth", "127.0.0.3"))
+            {
+                Assert.True(new TRIAL.WELLATRA.ClassLibrary.SendMail().SetSendMailMessage("user", "secret", "127.0.0.3",
+                    "me@example.com", "a@example.com", "", "", "Logged in", "Text", "", false));
+                Assert.Contains("X-RcptTo: a@example.com", server.Mail("Logged in"));
+            }
         }
 
         [Fact]

@@ -10,23 +10,23 @@ using Xunit;
 namespace CSharpParts.Tests
 {
     /// <summary>
-    /// Debian's aiosmtpd on 127.0.0.1 through tests/smtp_server.py, storing each message in a
-    /// maildir; with tls it requires STARTTLS and takes any login.
+    /// Debian's aiosmtpd on 127.0.0.1, or the host given, through tests/smtp_server.py, storing each
+    /// message in a maildir; options as the script takes them.
     /// </summary>
     public sealed class SmtpServer : IDisposable
     {
         readonly string folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
         readonly Process server;
 
-        public SmtpServer(int port, bool tls)
+        public SmtpServer(int port, string options = "", string host = "127.0.0.1")
         {
             Directory.CreateDirectory(folder);
             var script = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "smtp_server.py");
-            server = Process.Start(new ProcessStartInfo("/usr/bin/python3", $"{script} {port} mail{(tls ? " --tls" : "")}")
+            server = Process.Start(new ProcessStartInfo("/usr/bin/python3", $"{script} {host}:{port} mail {options}")
                 { UseShellExecute = false, WorkingDirectory = folder });
             for (var i = 0; i < 200; i++)
             {
-                try { using (new TcpClient("127.0.0.1", port)) break; }
+                try { using (new TcpClient(host, port)) break; }
                 catch (SocketException) { Thread.Sleep(100); }
             }
         }
@@ -59,8 +59,8 @@ namespace CSharpParts.Tests
     /// </summary>
     public sealed class SmtpServers : IDisposable
     {
-        public readonly SmtpServer Plain = new SmtpServer(25, false);
-        public readonly SmtpServer Tls = new SmtpServer(587, true);
+        public readonly SmtpServer Plain = new SmtpServer(25);
+        public readonly SmtpServer Tls = new SmtpServer(587, "--tls");
 
         public SmtpServers()
         {

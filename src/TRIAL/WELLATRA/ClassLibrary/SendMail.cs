@@ -93,9 +93,22 @@ namespace TRIAL.WELLATRA.ClassLibrary
                 Item.Fields.Add
                 ("http://schemas.microsoft.com/cdo/configuration/smtpaccountname", strFrom);
 
-                // "0" selects anonymous SMTP, so no account credentials are sent with the message.
+                // Without a user, "0" selects anonymous SMTP. With one, the server is logged in to
+                // with MailUser and MailPass: CDO takes "1" for that, while Mono logs in for any
+                // value but "1".
+                bool login = MailUser != string.Empty;
                 Item.Fields.Add
-                ("http://schemas.microsoft.com/cdo/configuration/smtpauthenticate", "0");
+                ("http://schemas.microsoft.com/cdo/configuration/smtpauthenticate",
+                 !login ? "0" : Type.GetType("Mono.Runtime") == null ? "1" : "2");
+
+                if (login)
+                {
+                    Item.Fields.Add
+                    ("http://schemas.microsoft.com/cdo/configuration/sendusername", MailUser);
+
+                    Item.Fields.Add
+                    ("http://schemas.microsoft.com/cdo/configuration/sendpassword", MailPass);
+                }
 
 
                 Item.Fields.Add
