@@ -62,10 +62,13 @@ Public Class Class_h_Form
             '--rechts unten
             xB = New Rectangle(Allgemein.voffset_schatten, f.Height - Allgemein.voffset_schatten, f.Width, f.Height)
             Dim xUnten_links As New Drawing2D.LinearGradientBrush(xB, Color.DarkGray, Color.WhiteSmoke, Drawing2D.LinearGradientMode.Vertical)
-            e.Graphics.FillRectangle(Brushes.DarkGray, xB)
+            e.Graphics.FillRectangle(xUnten_links, xB)
             xB = New Rectangle(f.Width - Allgemein.voffset_schatten, Allgemein.voffset_schatten, f.Width, f.Height)
             Dim xUnten_rechts As New Drawing2D.LinearGradientBrush(xB, Color.DarkGray, Color.WhiteSmoke, Drawing2D.LinearGradientMode.Horizontal)
-            e.Graphics.FillRectangle(Brushes.DarkGray, xB)
+            e.Graphics.FillRectangle(xUnten_rechts, xB)
+            xUnten_links.Dispose()
+            xUnten_rechts.Dispose()
+            path.Dispose()
         Catch ex As Exception
         End Try
     End Sub

@@ -340,7 +340,8 @@ Public Class Class_sendmail
             i = UBound(xfeld)
 
             For ii = 0 To i - 1
-                message.To.Add(Trim(xfeld(ii)))
+                ' An empty part, as between two ';', is skipped.
+                If Trim(xfeld(ii)) <> "" Then message.To.Add(Trim(xfeld(ii)))
             Next
 
             ' cc
@@ -351,7 +352,7 @@ Public Class Class_sendmail
                 Dim xfeld1() As String = Split(xform_cc, ";")
                 i = UBound(xfeld1)
                 For ii = 0 To i - 1
-                    message.CC.Add(Trim(xfeld1(ii)))
+                    If Trim(xfeld1(ii)) <> "" Then message.CC.Add(Trim(xfeld1(ii)))
                 Next
             End If
 
@@ -363,7 +364,7 @@ Public Class Class_sendmail
                 Dim xfeld2() As String = Split(xform_bcc, ";")
                 i = UBound(xfeld2)
                 For ii = 0 To i - 1
-                    message.Bcc.Add(Trim(xfeld2(ii)))
+                    If Trim(xfeld2(ii)) <> "" Then message.Bcc.Add(Trim(xfeld2(ii)))
                 Next
             End If
 
@@ -422,6 +423,10 @@ Public Class Class_sendmail
 
             ' versenden
             client.Send(message)
+            ' Closes the attachments' files and the connection.
+            message.Attachments.Dispose()
+            message.Dispose()
+            client.Dispose()
 
             xret = True
         Catch ex As Exception
@@ -681,6 +686,7 @@ Public Class Class_sendmail
             Catch ex As Exception
                 xerr_description = xhost & " (Port " & xport & ") ist nicht erreichbar."
             End Try
+            xsocket.Close()
         Catch ex As Exception
             xerr_description = xhost & " (Port " & xport & ") ist nicht erreichbar."
             xRet = False

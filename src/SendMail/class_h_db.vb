@@ -46,6 +46,7 @@ Public Class class_h_db
         ' ADOX is bound late. Errors from Create reach the caller, since there is no Try here.
         Dim ADOX_Catalog = CreateObject("ADOX.Catalog")
         ADOX_Catalog.create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & xfilename)
+        Return True
     End Function
     Public Shared Function db_open() As Boolean
 
@@ -677,12 +678,10 @@ Public Class class_h_db
                         "-" & Format(xvon, "MM") & _
                         "-" & Format(xvon, "yyyy") & " 00:00:00'"
 
-        ' The end date carries no time, so it compares as midnight. From the 1st to the 3rd
-        ' therefore covers the 1st 00:00:00 up to the 3rd 00:00:00 and excludes later rows on the
-        ' 3rd.
+        ' The end day is included up to 23:59:59, as in sql_datum_am.
         sql_datum_von_bis = sql_datum_von_bis & " AND '" & Format(xbis, "dd") & _
                         "-" & Format(xbis, "MM") & _
-                        "-" & Format(xbis, "yyyy") & "' "
+                        "-" & Format(xbis, "yyyy") & " 23:59:59' "
 
     End Function
     Public Shared Function sql_datum_am(ByVal xam As Date) As String

@@ -87,9 +87,6 @@ Public Class Class_h_form_controls
             mypen = New Pen(xcolor, xwidth)
             ctl = xf.GetNextControl(xf, True)
             Do While Not (ctl Is Nothing)
-                ' At the end of the tab order this yields Nothing. typ_get then returns "", so
-                ' nothing is drawn for it.
-                ctl = xf.GetNextControl(ctl, True)
                 If typ_get(ctl) = "TextBox" Then
                     xte = ctl
                     xte.BorderStyle = BorderStyle.FixedSingle
@@ -102,6 +99,8 @@ Public Class Class_h_form_controls
                     ' 100x20 gets 9,19,101,21.
                     g.DrawRectangle(mypen, New Rectangle(xte.Left + addRect - 1, xte.Top + addHeight - 1, xte.Width + 1, xte.Height + 1))
                 End If
+                ' At the end of the tab order this yields Nothing and the loop ends.
+                ctl = xf.GetNextControl(ctl, True)
             Loop
             mypen.Dispose()
         Catch ex As Exception
@@ -189,6 +188,7 @@ Public Class Class_h_form_controls
             g.DrawArc(pen_white, xleft + xwidth - (2 * xradius), xtop, xradius * 2, xradius * 2, 270, 90)
             g.DrawArc(pen_white, xleft, xtop + xheight - (2 * xradius), xradius * 2, xradius * 2, 90, 90)
             g.DrawArc(pen_white, xleft + xwidth - (2 * xradius), xtop + xheight - (2 * xradius), xradius * 2, xradius * 2, 0, 90)
+            pen_white.Dispose()
         Catch ex As Exception
         End Try
     End Sub

@@ -14,7 +14,7 @@ Public Class FormTests
             Fill(server.Port, "Send now")
             With Allgemein.f
                 .smtp_to.Text = "a@example.com; b@example.com;"
-                .smtp_cc.Text = "c@example.com;d@example.com"
+                .smtp_cc.Text = "c@example.com;;d@example.com"
                 .SMTP_BCC.Text = "hidden@example.com"
                 .mail_importance.Checked = True
                 .smtp_ssl.Checked = True
