@@ -29,7 +29,7 @@ if "--tls" in sys.argv:
 if "--auth" in sys.argv:
     options = dict(auth_required=True, auth_require_tls=False,
                    authenticator=lambda server, session, envelope, mechanism, data:
-                   AuthResult(success=(data.login, data.password) == (b"user", b"secret")))
+                   AuthResult(success=(data.login, data.password) == (b"user", b"secret"), handled=False))
 Controller(Mailbox(maildir), hostname=host or "127.0.0.1", port=int(port), **options).start()
 print("listening on %s:%s" % (host or "127.0.0.1", port), flush=True)
 threading.Event().wait()
