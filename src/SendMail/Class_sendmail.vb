@@ -35,14 +35,14 @@ Public Class Class_sendmail
         If f.smtp_rb.Checked = True Then
 
             ' SMTP-Server
-            Dim xmtp_server As String = ""
+            Dim xsmtp_server As String = ""
             If Len(f.smtp_server.Text) = 0 Then
                 xerror = "Es wurde kein Server (SMTP) eingegeben."
                 Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "check_settings()", "Prüfen", xerror)
                 status_fehler_show(xerror, True)
                 Exit Function
             Else
-                xmtp_server = f.smtp_server.Text
+                xsmtp_server = f.smtp_server.Text
             End If
 
             'SMTP-Server-Port
@@ -256,7 +256,7 @@ Public Class Class_sendmail
         Dim xerr_description As String = ""
 
         ' windows
-        Dim xmtp_server As String = ""
+        Dim xsmtp_server As String = ""
         Dim xsmtp_server_port As Integer = 25
         Try
 
@@ -264,7 +264,7 @@ Public Class Class_sendmail
             Dim message As New MailMessage()
 
             ' smtp-server
-            xmtp_server = f.smtp_server.Text
+            xsmtp_server = f.smtp_server.Text
             ' Text that does not convert to an integer, including empty text, falls back to port
             ' 25, and the check below turns 0 into 25 as well. "587" gives 587; "abc", "" or "0"
             ' give 25.
@@ -369,7 +369,7 @@ Public Class Class_sendmail
             End If
 
             ' server
-            client.Host = xmtp_server
+            client.Host = xsmtp_server
             client.Port = xsmtp_server_port
             ' Credentials are set only when both user and password are filled in. With either one
             ' empty, the client keeps its default credential settings.
@@ -435,7 +435,7 @@ Public Class Class_sendmail
 
             ' After a failure the server's TCP port is probed, so an unreachable host is reported
             ' as such. Only when the port answers is the exception text logged instead.
-            If check_tcp_port(xmtp_server, xsmtp_server_port, xerr_description) = False Then
+            If check_tcp_port(xsmtp_server, xsmtp_server_port, xerr_description) = False Then
                 status_fehler_show(xerr_description, True)
                 Class_h_log.write_log(vlog_eventlog, vlog_file, vlog_table, True, "send_mail_smtp()", "Fehler", xerr_description)
             Else
@@ -465,7 +465,7 @@ Public Class Class_sendmail
         status_fehler_show("")
 
         Dim xerr_description As String = ""
-        Dim xmtp_server As String = ""
+        Dim xsmtp_server As String = ""
         Dim xsmtp_server_port As Integer = 25
 
         Try
@@ -737,10 +737,10 @@ Public Class Class_sendmail
         End If
 
         ' smtp-server
-        Dim xmtp_server As String = ""
+        Dim xsmtp_server As String = ""
         If Len(f.smtp_server.Text) = 0 Then
         Else
-            xmtp_server = f.smtp_server.Text
+            xsmtp_server = f.smtp_server.Text
         End If
 
         'SMTP-Server-Port
@@ -850,7 +850,7 @@ Public Class Class_sendmail
             xoutlook_show = "0"
         End If
 
-        Class_h.ini_schreiben(vini_datei, "SMTP_Server", xmtp_server)
+        Class_h.ini_schreiben(vini_datei, "SMTP_Server", xsmtp_server)
         Class_h.ini_schreiben(vini_datei, "SMTP_Server_Port", xsmtp_server_port)
         Class_h.ini_schreiben(vini_datei, "SMTP_SSL", xsmtp_server_ssl)
         Class_h.ini_schreiben(vini_datei, "SMTP_user", xsmtp_user)
