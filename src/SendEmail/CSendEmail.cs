@@ -95,7 +95,7 @@ namespace SendEmail
 		public void SendMessagex(string subject, string messageBody, string fromAddress, string toAddress, string ccAddress,
 			string bccAddress, string attachments)
 		{
-			// The attachments are disposed with the message, which closes their files.
+			// The attachments are disposed on their own as well, which closes their files.
 			using (MailMessage MsgObj = new MailMessage())
 			using (MsgObj.Attachments)
 			{

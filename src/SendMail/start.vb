@@ -67,8 +67,8 @@ Public Class start
             c_mail.status_fehler_show("", True)
             Exit Sub
         End If
-        ' The count drops before it is shown. Starting at 5, the first tick shows 4 and the mail
-        ' goes out on the fifth tick, 5 seconds after the countdown begins.
+        ' The count drops before it is shown. Starting at 6, the first tick shows 5 and the mail
+        ' goes out on the sixth tick, 6 seconds after the countdown begins.
         vmail_start_seconds = vmail_start_seconds - 1
         If vmail_start_seconds = 1 Then
             c_mail.status_show("Mail wird in " & vmail_start_seconds & " Sekunde versendet.", False)
