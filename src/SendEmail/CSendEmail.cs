@@ -57,104 +57,106 @@ namespace SendEmail
 		/// </summary>
 		public void SendMessage(string subject, string messageBody, string fromAddress, string toAddress, string ccAddress)
 		{
-			using (MailMessage MsgObj = new MailMessage())
-			using (SmtpClient SMTPObj = new SmtpClient())
+			MailMessage MsgObj = new MailMessage();
+			SmtpClient SMTPObj = new SmtpClient();
+
+			MsgObj.From = new MailAddress(fromAddress);
+			if(toAddress.Trim().Length > 0)
 			{
-				MsgObj.From = new MailAddress(fromAddress);
-				if(toAddress.Trim().Length > 0)
-				{
-					string[] arrToAddress;
-					// Each part after splitting on ';' is one address; empty parts, as from a
-					// trailing or doubled ';', are skipped.
-					arrToAddress = toAddress.Split(';');
+				string[] arrToAddress;
+				// Each part after splitting on ';' is one address; empty parts, as from a
+				// trailing or doubled ';', are skipped.
+				arrToAddress = toAddress.Split(';');
 
-					foreach(string To in arrToAddress)
-					{
-						if(To.Trim().Length > 0)
-							MsgObj.To.Add(new MailAddress(To.Trim()));
-					}
-				}
-				if(ccAddress.Trim().Length > 0)
+				foreach(string To in arrToAddress)
 				{
-					string[] arrCCAddress;
-					arrCCAddress = ccAddress.Split(';');
-					foreach(string CC in arrCCAddress)
-					{
-						if(CC.Trim().Length > 0)
-							MsgObj.CC.Add(new MailAddress(CC.Trim()));
-					}
+					if(To.Trim().Length > 0)
+						MsgObj.To.Add(new MailAddress(To.Trim()));
 				}
-				MsgObj.Subject = subject.Trim();
-				MsgObj.Body = messageBody.Trim();
-				SMTPObj.Host = mSMTPServer.Trim();
-
-				SMTPObj.Send(MsgObj);
 			}
+			if(ccAddress.Trim().Length > 0)
+			{
+				string[] arrCCAddress;
+				arrCCAddress = ccAddress.Split(';');
+				foreach(string CC in arrCCAddress)
+				{
+					if(CC.Trim().Length > 0)
+						MsgObj.CC.Add(new MailAddress(CC.Trim()));
+				}
+			}
+			MsgObj.Subject = subject.Trim();
+			MsgObj.Body = messageBody.Trim();
+			SMTPObj.Host = mSMTPServer.Trim();
+
+			SMTPObj.Send(MsgObj);
+			MsgObj.Dispose();
+			SMTPObj.Dispose();
 		}
 
 		public void SendMessagex(string subject, string messageBody, string fromAddress, string toAddress, string ccAddress,
 			string bccAddress, string attachments)
 		{
-			// The attachments are disposed on their own as well, which closes their files.
-			using (MailMessage MsgObj = new MailMessage())
-			using (MsgObj.Attachments)
-			{
-				MsgObj.From = new MailAddress(fromAddress);
+			MailMessage MsgObj = new MailMessage();
 
-				if(toAddress.Trim().Length > 0)
+			MsgObj.From = new MailAddress(fromAddress);
+
+			if(toAddress.Trim().Length > 0)
+			{
+				string[] arrToAddress;
+				arrToAddress = toAddress.Split(';');
+				foreach(string To in arrToAddress)
 				{
-					string[] arrToAddress;
-					arrToAddress = toAddress.Split(';');
-					foreach(string To in arrToAddress)
-					{
-						if(To.Trim().Length > 0)
-							MsgObj.To.Add(new MailAddress(To.Trim()));
-					}
-				}
-				if(ccAddress.Trim().Length > 0)
-				{
-					string[] arrCCAddress;
-					arrCCAddress = ccAddress.Split(';');
-					foreach(string CC in arrCCAddress)
-					{
-						if(CC.Trim().Length > 0)
-							MsgObj.CC.Add(new MailAddress(CC.Trim()));
-					}
-				}
-				if(bccAddress.Trim().Length > 0)
-				{
-					string[] arrbccAddress;
-					arrbccAddress = bccAddress.Split(';');
-					foreach(string bcc in arrbccAddress)
-					{
-						if(bcc.Trim().Length > 0)
-							MsgObj.Bcc.Add(new MailAddress(bcc.Trim()));
-					}
-				}
-				if(attachments.Trim().Length > 0)
-				{
-					string[] arrAttachments;
-					// Each non-empty part is taken as a file path, trimmed, and the file is
-					// opened when the Attachment is created.
-					arrAttachments = attachments.Split(';');
-					foreach(string att in arrAttachments)
-					{
-						if(att.Trim().Length > 0)
-							MsgObj.Attachments.Add(new Attachment(att.Trim()));
-					}
-				}
-			
-				MsgObj.Subject = subject;
-				MsgObj.Body = messageBody;
-				using (SmtpClient SMTPObj = new SmtpClient(mSMTPServer, mSMTPPort))
-				{
-					// Credentials are always set here, even when the username and password are empty.
-					SMTPObj.Credentials = new System.Net.NetworkCredential(mSMTPUsername, mSMTPPassword);
-					SMTPObj.EnableSsl = mSMTPSSL;
-			   
-					SMTPObj.Send(MsgObj);
+					if(To.Trim().Length > 0)
+						MsgObj.To.Add(new MailAddress(To.Trim()));
 				}
 			}
+			if(ccAddress.Trim().Length > 0)
+			{
+				string[] arrCCAddress;
+				arrCCAddress = ccAddress.Split(';');
+				foreach(string CC in arrCCAddress)
+				{
+					if(CC.Trim().Length > 0)
+						MsgObj.CC.Add(new MailAddress(CC.Trim()));
+				}
+			}
+			if(bccAddress.Trim().Length > 0)
+			{
+				string[] arrbccAddress;
+				arrbccAddress = bccAddress.Split(';');
+				foreach(string bcc in arrbccAddress)
+				{
+					if(bcc.Trim().Length > 0)
+						MsgObj.Bcc.Add(new MailAddress(bcc.Trim()));
+				}
+			}
+			if(attachments.Trim().Length > 0)
+			{
+				string[] arrAttachments;
+				// Each non-empty part is taken as a file path, trimmed, and the file is
+				// opened when the Attachment is created.
+				arrAttachments = attachments.Split(';');
+				foreach(string att in arrAttachments)
+				{
+					if(att.Trim().Length > 0)
+						MsgObj.Attachments.Add(new Attachment(att.Trim()));
+				}
+			}
+			
+			MsgObj.Subject = subject;
+			MsgObj.Body = messageBody;
+			SmtpClient SMTPObj = new SmtpClient(mSMTPServer, mSMTPPort);
+			
+			
+				// Credentials are always set here, even when the username and password are empty.
+				SMTPObj.Credentials = new System.Net.NetworkCredential(mSMTPUsername, mSMTPPassword);
+				SMTPObj.EnableSsl = mSMTPSSL;
+			   
+				SMTPObj.Send(MsgObj);
+				// The attachments are disposed on their own, which closes their files.
+				MsgObj.Attachments.Dispose();
+				MsgObj.Dispose();
+				SMTPObj.Dispose();
 		}
 
 		

@@ -15,26 +15,25 @@ Public Class class_h_image
 
         Dim ximage As Image = Nothing
         Try
-            ' The source and the drawing surface are released at End Using, also on an error.
-            Using vimg As Image = Image.FromFile(xsource_filename)
-                Dim xbmp As New Bitmap(xwidth, xheight)
-                ' Copies the source DPI so the resized image keeps the same resolution metadata as the
-                ' source.
-                xbmp.SetResolution(vimg.HorizontalResolution, vimg.VerticalResolution)
+            Dim vimg As Image = Image.FromFile(xsource_filename)
+            Dim xbmp As New Bitmap(xwidth, xheight)
+            ' Copies the source DPI so the resized image keeps the same resolution metadata as the
+            ' source.
+            xbmp.SetResolution(vimg.HorizontalResolution, vimg.VerticalResolution)
 
-                Using grafik As Graphics = Graphics.FromImage(xbmp)
-                    grafik.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                    ' The source rectangle covers the whole source, so the full picture is scaled into the
-                    ' target size.
-                    grafik.DrawImage(vimg, New Rectangle(0, 0, xwidth, xheight), New Rectangle(0, 0, vimg.Width, vimg.Height), GraphicsUnit.Pixel)
-                End Using
-                ximage = xbmp
-                If xdestination_filename <> "" Then
-                    ' The file is always written as PNG, whatever extension xdestination_filename
-                    ' carries.
-                    xbmp.Save(xdestination_filename, Drawing.Imaging.ImageFormat.Png)
-                End If
-            End Using
+            Dim grafik As Graphics = Graphics.FromImage(xbmp)
+            grafik.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+            ' The source rectangle covers the whole source, so the full picture is scaled into the
+            ' target size.
+            grafik.DrawImage(vimg, New Rectangle(0, 0, xwidth, xheight), New Rectangle(0, 0, vimg.Width, vimg.Height), GraphicsUnit.Pixel)
+            grafik.Dispose()
+            vimg.Dispose()
+            ximage = xbmp
+            If xdestination_filename <> "" Then
+                ' The file is always written as PNG, whatever extension xdestination_filename
+                ' carries.
+                xbmp.Save(xdestination_filename, Drawing.Imaging.ImageFormat.Png)
+            End If
         Catch ex As Exception
             If xsilent = False Then
                 MsgBox("Beim Ändern der Größe der Datei '" & xsource_filename & "' ist ein Fehler aufgetreten (" & Err.Description & ")", MsgBoxStyle.Critical, xcaption)
@@ -86,19 +85,18 @@ Public Class class_h_image
         Dim ximgthumb As Image = Nothing
 
         Try
-            ' The full-size source is released at End Using, also on an error.
-            Using vimg As Image = Image.FromFile(xsource_filename)
+            Dim vimg As Image = Image.FromFile(xsource_filename)
 
-                ' The abort callback and callback data are not used by GDI+, so Nothing and
-                ' IntPtr.Zero are passed.
-                Dim xthumb As Image = vimg.GetThumbnailImage(xwidth, xheight, Nothing, IntPtr.Zero)
-                ximgthumb = xthumb
-                If xdestination_filename <> "" Then
-                    ' The thumbnail is always saved as JPEG, unlike resize and overlay, which write
-                    ' PNG.
-                    xthumb.Save(xdestination_filename, Drawing.Imaging.ImageFormat.Jpeg)
-                End If
-            End Using
+            ' The abort callback and callback data are not used by GDI+, so Nothing and
+            ' IntPtr.Zero are passed.
+            Dim xthumb As Image = vimg.GetThumbnailImage(xwidth, xheight, Nothing, IntPtr.Zero)
+            vimg.Dispose()
+            ximgthumb = xthumb
+            If xdestination_filename <> "" Then
+                ' The thumbnail is always saved as JPEG, unlike resize and overlay, which write
+                ' PNG.
+                xthumb.Save(xdestination_filename, Drawing.Imaging.ImageFormat.Jpeg)
+            End If
 
         Catch ex As Exception
             If xsilent = False Then
@@ -147,12 +145,12 @@ Public Class class_h_image
             Dim vimg As Image = Image.FromFile(xsource_filename)
             ' Graphics.FromImage throws for indexed-colour sources such as many GIFs. That lands
             ' in the Catch and returns Nothing.
-            ' The drawing surface and the second image are released at End Using; the first image is
-            ' the result.
-            Using grafik As Graphics = Graphics.FromImage(vimg), xbmp As Bitmap = New Bitmap(xsource_filename_2)
-                grafik.DrawImage(xbmp, New Point(0, 0))
-                grafik.Save()
-            End Using
+            Dim grafik As Graphics = Graphics.FromImage(vimg)
+            Dim xbmp As Bitmap = New Bitmap(xsource_filename_2)
+            grafik.DrawImage(xbmp, New Point(0, 0))
+            grafik.Save()
+            grafik.Dispose()
+            xbmp.Dispose()
             ximage = vimg
             If xdestination_filename <> "" Then
                 vimg.Save(xdestination_filename, Drawing.Imaging.ImageFormat.Png)

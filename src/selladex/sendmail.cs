@@ -130,17 +130,11 @@ namespace selladex
             // SSL is applied here rather than in init, so the choice made at init time takes
             // effect only when the message is sent.
             smtp.EnableSsl = use_ssl;
+            smtp.Send(msg);
             // The message is sent once: then it, its attachments and the client are released.
-            try
-            {
-                smtp.Send(msg);
-            }
-            finally
-            {
-                msg.Attachments.Dispose();
-                msg.Dispose();
-                smtp.Dispose();
-            }
+            msg.Attachments.Dispose();
+            msg.Dispose();
+            smtp.Dispose();
             return true;
         }
     }
